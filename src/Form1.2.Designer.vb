@@ -1,0 +1,56 @@
+Public Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label42 As System.Windows.Forms.Label
+    Friend WithEvents Label43 As System.Windows.Forms.Label
+    Friend WithEvents Label44 As System.Windows.Forms.Label
+    Friend WithEvents Label45 As System.Windows.Forms.Label
+    Friend WithEvents Label46 As System.Windows.Forms.Label
+    Friend WithEvents Label47 As System.Windows.Forms.Label
+    Friend WithEvents Label48 As System.Windows.Forms.Label
+    Friend WithEvents Label49 As System.Windows.Forms.Label
+    Friend WithEvents Label50 As System.Windows.Forms.Label
+    Friend WithEvents Label51 As System.Windows.Forms.Label
+    Friend WithEvents Label52 As System.Windows.Forms.Label
+    Friend WithEvents Label53 As System.Windows.Forms.Label
+    Friend WithEvents Label54 As System.Windows.Forms.Label
+    Friend WithEvents Label55 As System.Windows.Forms.Label
+    Friend WithEvents Label56 As System.Windows.Forms.Label
+    Friend WithEvents Label57 As System.Windows.Forms.Label
+    Friend WithEvents Label58 As System.Windows.Forms.Label
+    Friend WithEvents Label59 As System.Windows.Forms.Label
+    Friend WithEvents Label60 As System.Windows.Forms.Label
+    Friend WithEvents Label61 As System.Windows.Forms.Label
+    Friend WithEvents Label62 As System.Windows.Forms.Label
+    Friend WithEvents Label63 As System.Windows.Forms.Label
+    Friend WithEvents Label64 As System.Windows.Forms.Label
+    Friend WithEvents Label65 As System.Windows.Forms.Label
+    Friend WithEvents DAC2Control As System.Windows.Forms.NumericUpDown
+    Friend WithEvents DAC2ScrollBar As System.Windows.Forms.HScrollBar
+    Friend WithEvents DAC3Control As System.Windows.Forms.NumericUpDown
+    Friend WithEvents DAC3ScrollBar As System.Windows.Forms.HScrollBar
+    Friend WithEvents DAC6Control As System.Windows.Forms.NumericUpDown
+    Friend WithEvents DAC6ScrollBar As System.Windows.Forms.HScrollBar
+    Friend WithEvents DAC5Control As System.Windows.Forms.NumericUpDown
+    Friend WithEvents DAC5ScrollBar As System.Windows.Forms.HScrollBar
+    Friend WithEvents DAC4Control As System.Windows.Forms.NumericUpDown
+    Friend WithEvents DAC4ScrollBar As System.Windows.Forms.HScrollBar
+    Friend WithEvents DAC12Control As System.Windows.Forms.NumericUpDown
+    Friend WithEvents DAC12ScrollBar As System.Windows.Forms.HScrollBar
+    Friend WithEvents DAC11Control As System.Windows.Forms.NumericUpDown
+    Friend WithEvents DAC11ScrollBar As System.Windows.Forms.HScrollBar
+    Friend WithEvents DAC10Control As System.Windows.Forms.NumericUpDown
+    Friend WithEvents DAC10ScrollBar As System.Windows.Forms.HScrollBar
+    Friend WithEvents DAC9Control As System.Windows.Forms.NumericUpDown
+    Friend WithEvents DAC9ScrollBar As System.Windows.Forms.HScrollBar
+    Friend WithEvents DAC8Control As System.Windows.Forms.NumericUpDown
+    Friend WithEvents DAC8ScrollBar As System.Windows.Forms.HScrollBar
+    Friend WithEvents DAC7Control As System.Windows.Forms.NumericUpDown
+    Friend WithEvents DAC7ScrollBar As System.Windows.Forms.HScrollBar
+    Friend WithEvents DAC1ZeroButton As System.Windows.Forms.Button
+    Friend WithEvents DAC2ZeroButton As System.Windows.Forms.Button
+    Friend WithEvents DAC4ZeroButton As System.Windows.Forms.Button
+    Friend WithEvents DAC3ZeroButton As System.Windows.Forms.Button
+    Friend WithEvents DAC8ZeroButton As System.Windows.Forms.Button
+    Friend WithEvents DAC7ZeroButton As System.Windows.Forms.Button
+End Class
