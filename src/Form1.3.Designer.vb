@@ -3001,7 +3001,7 @@ Partial Class Form1
         Me.Label93.Name = "Label93"
         Me.Label93.Size = New System.Drawing.Size(80, 16)
         Me.Label93.TabIndex = 13
-        Me.Label93.Text = "Parity:"
+        Me.Label93.Text = "Box Index:"
         '
         'Form1
         '

@@ -1,29 +1,6 @@
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' The Declare entries bind to SerialMotorBoxDll.dll on first call. A missing DLL or entry
-    ''' point therefore raises an exception at that call, not at form load. Int16 and Int32 map to
-    ''' 16- and 32-bit native integers, and each function returns an Int32 status.
-    ''' </summary>
-    Private Declare Auto Function SetMotorInitialPosition Lib "SerialMotorBoxDll.dll" (ByVal motorGroup As Int16, ByVal motor As Int16, ByVal position As Int32, ByVal boxIndex As Int32) As Int32
-    Private Declare Auto Function MoveMotor Lib "SerialMotorBoxDll.dll" (ByVal motorGroup As Int16, ByVal motor As Int16, ByVal steps As Int32, ByVal mode As Int16, ByVal waitState As Int16, ByVal boxIndex As Int32) As Int32
-    Private Declare Auto Function HomeMotor Lib "SerialMotorBoxDll.dll" (ByVal motorGroup As Int16, ByVal motor As Int16, ByVal boxIndex As Int32) As Int32
-    Private Declare Auto Function HomeMotorAllAxes Lib "SerialMotorBoxDll.dll" (ByVal motorGroup As Int16, ByVal boxIndex As Int32) As Int32
-    Private Declare Auto Function EnableDACs Lib "SerialMotorBoxDll.dll" (ByVal boxIndex As Int32) As Int32
-    Private Declare Auto Function TriStateDACs Lib "SerialMotorBoxDll.dll" (ByVal boxIndex As Int32) As Int32
-    ''' <summary>
-    ''' The ByRef Int16 passes a pointer the DLL writes into. Only the low eight bits are used by
-    ''' the callers.
-    ''' </summary>
-    Private Declare Auto Function ReadDigitalInputs Lib "SerialMotorBoxDll.dll" (ByRef digitalInputs As Int16, ByVal boxIndex As Int32) As Int32
-    Private Declare Auto Function ReadKnobBoxSwitches Lib "SerialMotorBoxDll.dll" (ByRef digitalInputs As Int16, ByVal boxIndex As Int32) As Int32
-    Private Declare Auto Function SetDigitalOutputs Lib "SerialMotorBoxDll.dll" (ByVal digitalOutputs As Int16, ByVal boxIndex As Int32) As Int32
-    Private Declare Auto Function HomeMotorBackoff Lib "SerialMotorBoxDll.dll" (ByVal motorGroup As Int16, ByVal boxIndex As Int32) As Int32
-    ''' <summary>
-    ''' Speed travels as one Byte, so only 0–255 can be sent; the caller's conversion enforces this.
-    ''' </summary>
-    Private Declare Auto Function HomeMotorSpeed Lib "SerialMotorBoxDll.dll" (ByVal motorGroup As Int16, ByVal speed As Byte, ByVal boxIndex As Int32) As Int32
     Private Sub DACTriStateSwitch_StateChanged(sender As Object, e As NationalInstruments.UI.ActionEventArgs) Handles DACTriStateSwitch.StateChanged
 
         ' Until comms are initialized the switch can move, but its caption and the DACs stay
