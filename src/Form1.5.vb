@@ -36,7 +36,7 @@ Partial Public Class Form1
                      Convert.ToInt32(Me.DataBitsControl.Value), _
                      Convert.ToInt32(Me.StopBitsControl.Value), _
                      Convert.ToInt32(Me.ParityControl.Value), _
-                     0)
+                     m_iBoxIndex)
         Me.MotorPanel.Enabled = True
         Me.ShutterDACPanel.Enabled = True
         Me.DigitalIOSwitchPanel.Enabled = True
