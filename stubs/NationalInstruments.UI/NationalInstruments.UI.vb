@@ -27,9 +27,10 @@ Namespace WindowsForms
 
         Private m_Value As Boolean
         Private m_Caption As String = ""
-        Private m_CaptionPosition As CaptionPosition = CaptionPosition.Left
-        Private m_CaptionForeColor As Color = SystemColors.ControlText
-        Private m_CaptionBackColor As Color = SystemColors.Control
+
+        Public Property CaptionPosition As CaptionPosition = CaptionPosition.Left
+        Public Property CaptionForeColor As Color = SystemColors.ControlText
+        Public Property CaptionBackColor As Color = SystemColors.Control
 
         Public Event StateChanged(sender As Object, e As ActionEventArgs)
 
@@ -60,36 +61,6 @@ Namespace WindowsForms
             End Set
         End Property
 
-        Public Property CaptionPosition As CaptionPosition
-            Get
-                Return m_CaptionPosition
-            End Get
-            Set(value As CaptionPosition)
-                m_CaptionPosition = value
-                Invalidate()
-            End Set
-        End Property
-
-        Public Property CaptionForeColor As Color
-            Get
-                Return m_CaptionForeColor
-            End Get
-            Set(value As Color)
-                m_CaptionForeColor = value
-                Invalidate()
-            End Set
-        End Property
-
-        Public Property CaptionBackColor As Color
-            Get
-                Return m_CaptionBackColor
-            End Get
-            Set(value As Color)
-                m_CaptionBackColor = value
-                Invalidate()
-            End Set
-        End Property
-
         Protected Overrides Sub OnClick(e As EventArgs)
             MyBase.OnClick(e)
             If Enabled Then
@@ -107,7 +78,7 @@ Namespace WindowsForms
                 Dim across = Math.Min(g.MeasureString(m_Caption, Font).ToSize().Width + 4, Width - 12)
                 Dim strip = New Rectangle(0, 0, across, Height)
                 body = New Rectangle(across, 0, Width - across, Height)
-                Using back As New SolidBrush(m_CaptionBackColor), fore As New SolidBrush(m_CaptionForeColor), format As New StringFormat()
+                Using back As New SolidBrush(CaptionBackColor), fore As New SolidBrush(CaptionForeColor), format As New StringFormat()
                     format.Alignment = StringAlignment.Center
                     format.LineAlignment = StringAlignment.Center
                     g.FillRectangle(back, strip)
@@ -148,7 +119,8 @@ Namespace WindowsForms
         Implements ISupportInitialize
 
         Private m_Value As Boolean
-        Private m_OnColor As Color = Color.Lime
+
+        Public Property OnColor As Color = Color.Lime
 
         Public Sub New()
             SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.ResizeRedraw Or ControlStyles.UserPaint, True)
@@ -164,22 +136,12 @@ Namespace WindowsForms
             End Set
         End Property
 
-        Public Property OnColor As Color
-            Get
-                Return m_OnColor
-            End Get
-            Set(value As Color)
-                m_OnColor = value
-                Invalidate()
-            End Set
-        End Property
-
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
             MyBase.OnPaint(e)
             Dim lamp = ClientRectangle
             lamp.Inflate(-3, -3)
             e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
-            Dim lit = If(m_Value, m_OnColor, Color.FromArgb(m_OnColor.R \ 4, m_OnColor.G \ 4, m_OnColor.B \ 4))
+            Dim lit = If(m_Value, OnColor, Color.FromArgb(OnColor.R \ 4, OnColor.G \ 4, OnColor.B \ 4))
             Using brush As New SolidBrush(lit)
                 e.Graphics.FillEllipse(brush, lamp)
             End Using
