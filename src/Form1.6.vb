@@ -635,11 +635,10 @@ Partial Public Class Form1
             If (MotorZHomeBackoffControl.Value <> 0) Then
                 status = MoveMotor(motorGroup, ZMotor, MotorZHomeBackoffControl.Value, 1, 0, m_iBoxIndex)
             End If
+            status = SetMotorInitialPosition(motorGroup, XMotor, position, m_iBoxIndex)
+            status = SetMotorInitialPosition(motorGroup, YMotor, position, m_iBoxIndex)
+            status = SetMotorInitialPosition(motorGroup, ZMotor, position, m_iBoxIndex)
         End If
-
-        status = SetMotorInitialPosition(motorGroup, XMotor, position, m_iBoxIndex)
-        status = SetMotorInitialPosition(motorGroup, YMotor, position, m_iBoxIndex)
-        status = SetMotorInitialPosition(motorGroup, ZMotor, position, m_iBoxIndex)
 
         ' All three displayed positions reset to 0 together, even without comms.
         m_XMotorPosition = 0
