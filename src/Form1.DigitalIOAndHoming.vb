@@ -9,14 +9,13 @@ Partial Public Class Form1
             Exit Sub
         End If
 
-        ' VB names are case-insensitive, so DacTriStateSwitch is the DACTriStateSwitch field. A
-        ' False switch enables the DACs and shows "Off"; True tri-states them and shows "On". The
+        ' A False switch enables the DACs and shows "Off"; True tri-states them and shows "On". The
         ' caption therefore reads as tri-state on or off.
-        If (DacTriStateSwitch.Value = False) Then
-            DacTriStateSwitch.Caption = "Off"
+        If (DACTriStateSwitch.Value = False) Then
+            DACTriStateSwitch.Caption = "Off"
             EnableDACs(m_iBoxIndex)
         Else
-            DacTriStateSwitch.Caption = "On"
+            DACTriStateSwitch.Caption = "On"
             TriStateDACs(m_iBoxIndex)
         End If
     End Sub
@@ -91,59 +90,59 @@ Partial Public Class Form1
             Exit Sub
         End If
 
-        Dim digitalInputs As Int16
+        Dim knobBoxSwitches As Int16
         Dim status As Int32
 
         ' As with the digital inputs, the status is ignored, and a value of 0 left in
-        ' digitalInputs shows every knob-box switch on.
-        status = ReadKnobBoxSwitches(digitalInputs, m_iBoxIndex)
+        ' knobBoxSwitches shows every knob-box switch on.
+        status = ReadKnobBoxSwitches(knobBoxSwitches, m_iBoxIndex)
 
         ' Knob-box bits are mapped reversed and inverted: bit 7 (128) drives switch 0, bit 0
         ' drives switch 7, and a clear bit shows the switch on. For example, a reading of 127
         ' (bits 0–6 set, bit 7 clear) turns switch 0 on and switches 1–7 off.
-        If ((digitalInputs And 128) = False) Then
+        If ((knobBoxSwitches And 128) = False) Then
             KnobBoxSwitch0.Value = True
         Else
             KnobBoxSwitch0.Value = False
         End If
 
-        If ((digitalInputs And 64) = False) Then
+        If ((knobBoxSwitches And 64) = False) Then
             KnobBoxSwitch1.Value = True
         Else
             KnobBoxSwitch1.Value = False
         End If
 
-        If ((digitalInputs And 32) = False) Then
+        If ((knobBoxSwitches And 32) = False) Then
             KnobBoxSwitch2.Value = True
         Else
             KnobBoxSwitch2.Value = False
         End If
 
-        If ((digitalInputs And 16) = False) Then
+        If ((knobBoxSwitches And 16) = False) Then
             KnobBoxSwitch3.Value = True
         Else
             KnobBoxSwitch3.Value = False
         End If
 
-        If ((digitalInputs And 8) = False) Then
+        If ((knobBoxSwitches And 8) = False) Then
             KnobBoxSwitch4.Value = True
         Else
             KnobBoxSwitch4.Value = False
         End If
 
-        If ((digitalInputs And 4) = False) Then
+        If ((knobBoxSwitches And 4) = False) Then
             KnobBoxSwitch5.Value = True
         Else
             KnobBoxSwitch5.Value = False
         End If
 
-        If ((digitalInputs And 2) = False) Then
+        If ((knobBoxSwitches And 2) = False) Then
             KnobBoxSwitch6.Value = True
         Else
             KnobBoxSwitch6.Value = False
         End If
 
-        If ((digitalInputs And 1) = False) Then
+        If ((knobBoxSwitches And 1) = False) Then
             KnobBoxSwitch7.Value = True
         Else
             KnobBoxSwitch7.Value = False

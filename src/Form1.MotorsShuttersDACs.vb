@@ -46,41 +46,42 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Maps the motor group drop-down to the port argument of every motor call. Index 0 becomes -1
-    ''' and any other index passes through unchanged, so 0 is never sent; for example index 2 gives
-    ''' 2. Form1_Load selects index 0, so -1 is the value used until the user picks another entry.
+    ''' Maps the motor group drop-down to the motorGroup argument of every motor call. Index 0
+    ''' becomes -1 and any other index passes through unchanged, so 0 is never sent; for example
+    ''' index 2 gives 2. Form1_Load selects index 0, so -1 is the value used until the user picks
+    ''' another entry.
     ''' </summary>
     Private Function GetMotorGroupSelection() As Int16
-        Dim port As Int16
+        Dim motorGroup As Int16
         If Me.MotorGroupControl.SelectedIndex = 0 Then
-            port = -1
+            motorGroup = -1
         Else
-            port = CShort(Me.MotorGroupControl.SelectedIndex)
+            motorGroup = CShort(Me.MotorGroupControl.SelectedIndex)
         End If
-        Return (port)
+        Return motorGroup
     End Function
 
     Private Sub MotorXAccelerationButton_Click(sender As Object, e As EventArgs) Handles MotorXAccelerationButton.Click
-        Dim port = GetMotorGroupSelection()
+        Dim motorGroup = GetMotorGroupSelection()
         If m_CommInitialized Then
             ' Acceleration and speed are sent but not cached, so nothing on the form records the
             ' value last applied. Convert.ToInt32 rounds a fractional control value half to even,
             ' for example 2.5 gives 2.
-            SetMotorAcceleration(port, XMotor, Convert.ToInt32(Me.MotorXAccelerationControl.Value), m_iBoxIndex)
+            SetMotorAcceleration(motorGroup, XMotor, Convert.ToInt32(Me.MotorXAccelerationControl.Value), m_iBoxIndex)
         End If
     End Sub
 
     Private Sub MotorYAccelerationButton_Click(sender As Object, e As EventArgs) Handles MotorYAccelerationButton.Click
-        Dim port = GetMotorGroupSelection()
+        Dim motorGroup = GetMotorGroupSelection()
         If m_CommInitialized Then
-            SetMotorAcceleration(port, YMotor, Convert.ToInt32(Me.MotorYAccelerationControl.Value), m_iBoxIndex)
+            SetMotorAcceleration(motorGroup, YMotor, Convert.ToInt32(Me.MotorYAccelerationControl.Value), m_iBoxIndex)
         End If
     End Sub
 
     Private Sub MotorZAccelerationButton_Click(sender As Object, e As EventArgs) Handles MotorZAccelerationButton.Click
-        Dim port = GetMotorGroupSelection()
+        Dim motorGroup = GetMotorGroupSelection()
         If m_CommInitialized Then
-            SetMotorAcceleration(port, ZMotor, Convert.ToInt32(Me.MotorZAccelerationControl.Value), m_iBoxIndex)
+            SetMotorAcceleration(motorGroup, ZMotor, Convert.ToInt32(Me.MotorZAccelerationControl.Value), m_iBoxIndex)
         End If
     End Sub
 
@@ -89,9 +90,9 @@ Partial Public Class Form1
     ''' X, Y and Z buttons, but in one call.
     ''' </summary>
     Private Sub AllMotorsAccelerationButton_Click(sender As Object, e As EventArgs) Handles AllMotorsAccelerationButton.Click
-        Dim port = GetMotorGroupSelection()
+        Dim motorGroup = GetMotorGroupSelection()
         If m_CommInitialized Then
-            SetMotorAccelerationAllAxes(port, Convert.ToInt32(Me.MotorXAccelerationControl.Value), _
+            SetMotorAccelerationAllAxes(motorGroup, Convert.ToInt32(Me.MotorXAccelerationControl.Value), _
                                                 Convert.ToInt32(Me.MotorYAccelerationControl.Value), _
                                                 Convert.ToInt32(Me.MotorZAccelerationControl.Value), _
                                                 m_iBoxIndex)
@@ -99,30 +100,30 @@ Partial Public Class Form1
     End Sub
 
     Private Sub MotorXSpeedButton_Click(sender As Object, e As EventArgs) Handles MotorXSpeedButton.Click
-        Dim port = GetMotorGroupSelection()
+        Dim motorGroup = GetMotorGroupSelection()
         If m_CommInitialized Then
-            SetMotorSpeed(port, XMotor, Convert.ToInt32(Me.MotorXSpeedControl.Value), m_iBoxIndex)
+            SetMotorSpeed(motorGroup, XMotor, Convert.ToInt32(Me.MotorXSpeedControl.Value), m_iBoxIndex)
         End If
     End Sub
 
     Private Sub MotorYSpeedButton_Click(sender As Object, e As EventArgs) Handles MotorYSpeedButton.Click
-        Dim port = GetMotorGroupSelection()
+        Dim motorGroup = GetMotorGroupSelection()
         If m_CommInitialized Then
-            SetMotorSpeed(port, YMotor, Convert.ToInt32(Me.MotorYSpeedControl.Value), m_iBoxIndex)
+            SetMotorSpeed(motorGroup, YMotor, Convert.ToInt32(Me.MotorYSpeedControl.Value), m_iBoxIndex)
         End If
     End Sub
 
     Private Sub MotorZSpeedButton_Click(sender As Object, e As EventArgs) Handles MotorZSpeedButton.Click
-        Dim port = GetMotorGroupSelection()
+        Dim motorGroup = GetMotorGroupSelection()
         If m_CommInitialized Then
-            SetMotorSpeed(port, ZMotor, Convert.ToInt32(Me.MotorZSpeedControl.Value), m_iBoxIndex)
+            SetMotorSpeed(motorGroup, ZMotor, Convert.ToInt32(Me.MotorZSpeedControl.Value), m_iBoxIndex)
         End If
     End Sub
 
     Private Sub AllMotorsSpeedButton_Click(sender As Object, e As EventArgs) Handles AllMotorsSpeedButton.Click
-        Dim port = GetMotorGroupSelection()
+        Dim motorGroup = GetMotorGroupSelection()
         If m_CommInitialized Then
-            SetMotorSpeedAllAxes(port, Convert.ToInt32(Me.MotorXSpeedControl.Value), _
+            SetMotorSpeedAllAxes(motorGroup, Convert.ToInt32(Me.MotorXSpeedControl.Value), _
                                        Convert.ToInt32(Me.MotorYSpeedControl.Value), _
                                        Convert.ToInt32(Me.MotorZSpeedControl.Value), _
                                        m_iBoxIndex)
@@ -131,9 +132,9 @@ Partial Public Class Form1
 
     Private Sub MotorXInitialPositionButton_Click(sender As Object, e As EventArgs) Handles MotorXInitialPositionButton.Click
 
-        Dim port = GetMotorGroupSelection()
+        Dim motorGroup = GetMotorGroupSelection()
         If m_CommInitialized Then
-            SetMotorInitialPosition(port, XMotor, Convert.ToInt32(Me.MotorXInitialPositionControl.Value), _
+            SetMotorInitialPosition(motorGroup, XMotor, Convert.ToInt32(Me.MotorXInitialPositionControl.Value), _
                                        m_iBoxIndex)
 
         End If
@@ -145,9 +146,9 @@ Partial Public Class Form1
     End Sub
 
     Private Sub MotorYInitialPositionButton_Click(sender As Object, e As EventArgs) Handles MotorYInitialPositionButton.Click
-        Dim port = GetMotorGroupSelection()
+        Dim motorGroup = GetMotorGroupSelection()
         If m_CommInitialized Then
-            SetMotorInitialPosition(port, YMotor, Convert.ToInt32(Me.MotorYInitialPositionControl.Value), _
+            SetMotorInitialPosition(motorGroup, YMotor, Convert.ToInt32(Me.MotorYInitialPositionControl.Value), _
                                        m_iBoxIndex)
         End If
         m_YMotorPosition = Convert.ToInt32(Me.MotorYInitialPositionControl.Value)
@@ -156,9 +157,9 @@ Partial Public Class Form1
     End Sub
 
     Private Sub MotorZInitialPositionButton_Click(sender As Object, e As EventArgs) Handles MotorZInitialPositionButton.Click
-        Dim port = GetMotorGroupSelection()
+        Dim motorGroup = GetMotorGroupSelection()
         If m_CommInitialized Then
-            SetMotorInitialPosition(port, ZMotor, Convert.ToInt32(Me.MotorZInitialPositionControl.Value), _
+            SetMotorInitialPosition(motorGroup, ZMotor, Convert.ToInt32(Me.MotorZInitialPositionControl.Value), _
                                        m_iBoxIndex)
         End If
         m_ZMotorPosition = Convert.ToInt32(Me.MotorZInitialPositionControl.Value)
@@ -166,11 +167,11 @@ Partial Public Class Form1
     End Sub
 
     Private Sub AllMotorsPositionButton_Click(sender As Object, e As EventArgs) Handles AllMotorsPositionButton.Click
-        Dim port = GetMotorGroupSelection()
+        Dim motorGroup = GetMotorGroupSelection()
         If m_CommInitialized Then
             ' The same three controls feed the per-axis initial-position buttons. The cache below
             ' is set from them whether or not the call was made.
-            SetMotorInitialPositionAllAxes(port, Convert.ToInt32(Me.MotorXInitialPositionControl.Value), _
+            SetMotorInitialPositionAllAxes(motorGroup, Convert.ToInt32(Me.MotorXInitialPositionControl.Value), _
                                                  Convert.ToInt32(Me.MotorYInitialPositionControl.Value), _
                                                  Convert.ToInt32(Me.MotorZInitialPositionControl.Value), _
                                                  m_iBoxIndex)
@@ -196,16 +197,16 @@ Partial Public Class Form1
     End Sub
 
     Private Sub MotorXMoveAbsoluteButton_Click(sender As Object, e As EventArgs) Handles MotorXMoveAbsoluteButton.Click
-        Dim port = GetMotorGroupSelection()
+        Dim motorGroup = GetMotorGroupSelection()
         If m_CommInitialized Then
             ' The switch picks the fifth MoveMotor argument: 1 when on, matching the label text
             ' "Return control immediately after starting motor movement", and 0 otherwise. The
             ' fourth argument is 0 in the absolute handlers and 1 in the relative ones.
             If Me.MotorMoveModeSwitch.Value Then
-                MoveMotor(port, XMotor, Convert.ToInt32(Me.MotorXMoveAbsoluteControl.Value), _
+                MoveMotor(motorGroup, XMotor, Convert.ToInt32(Me.MotorXMoveAbsoluteControl.Value), _
                                         0, 1, m_iBoxIndex)
             Else
-                MoveMotor(port, XMotor, Convert.ToInt32(Me.MotorXMoveAbsoluteControl.Value), _
+                MoveMotor(motorGroup, XMotor, Convert.ToInt32(Me.MotorXMoveAbsoluteControl.Value), _
                                         0, 0, m_iBoxIndex)
             End If
 
@@ -217,13 +218,13 @@ Partial Public Class Form1
     End Sub
 
     Private Sub MotorYMoveAbsoluteButton_Click(sender As Object, e As EventArgs) Handles MotorYMoveAbsoluteButton.Click
-        Dim port = GetMotorGroupSelection()
+        Dim motorGroup = GetMotorGroupSelection()
         If m_CommInitialized Then
             If Me.MotorMoveModeSwitch.Value Then
-                MoveMotor(port, YMotor, Convert.ToInt32(Me.MotorYMoveAbsoluteControl.Value), _
+                MoveMotor(motorGroup, YMotor, Convert.ToInt32(Me.MotorYMoveAbsoluteControl.Value), _
                                         0, 1, m_iBoxIndex)
             Else
-                MoveMotor(port, YMotor, Convert.ToInt32(Me.MotorYMoveAbsoluteControl.Value), _
+                MoveMotor(motorGroup, YMotor, Convert.ToInt32(Me.MotorYMoveAbsoluteControl.Value), _
                                         0, 0, m_iBoxIndex)
             End If
 
@@ -233,13 +234,13 @@ Partial Public Class Form1
     End Sub
 
     Private Sub MotorZMoveAbsoluteButton_Click(sender As Object, e As EventArgs) Handles MotorZMoveAbsoluteButton.Click
-        Dim port = GetMotorGroupSelection()
+        Dim motorGroup = GetMotorGroupSelection()
         If m_CommInitialized Then
             If Me.MotorMoveModeSwitch.Value Then
-                MoveMotor(port, ZMotor, Convert.ToInt32(Me.MotorZMoveAbsoluteControl.Value), _
+                MoveMotor(motorGroup, ZMotor, Convert.ToInt32(Me.MotorZMoveAbsoluteControl.Value), _
                                         0, 1, m_iBoxIndex)
             Else
-                MoveMotor(port, ZMotor, Convert.ToInt32(Me.MotorZMoveAbsoluteControl.Value), _
+                MoveMotor(motorGroup, ZMotor, Convert.ToInt32(Me.MotorZMoveAbsoluteControl.Value), _
                                         0, 0, m_iBoxIndex)
             End If
         End If
@@ -249,13 +250,13 @@ Partial Public Class Form1
     End Sub
 
     Private Sub MotorXMoveRelativeButton_Click(sender As Object, e As EventArgs) Handles MotorXMoveRelativeButton.Click
-        Dim port = GetMotorGroupSelection()
+        Dim motorGroup = GetMotorGroupSelection()
         If m_CommInitialized Then
             If Me.MotorMoveModeSwitch.Value Then
-                MoveMotor(port, XMotor, Convert.ToInt32(Me.MotorXMoveRelativeControl.Value), _
+                MoveMotor(motorGroup, XMotor, Convert.ToInt32(Me.MotorXMoveRelativeControl.Value), _
                                         1, 1, m_iBoxIndex)
             Else
-                MoveMotor(port, XMotor, Convert.ToInt32(Me.MotorXMoveRelativeControl.Value), _
+                MoveMotor(motorGroup, XMotor, Convert.ToInt32(Me.MotorXMoveRelativeControl.Value), _
                                         1, 0, m_iBoxIndex)
             End If
         End If
@@ -268,13 +269,13 @@ Partial Public Class Form1
     End Sub
 
     Private Sub MotorYMoveRelativeButton_Click(sender As Object, e As EventArgs) Handles MotorYMoveRelativeButton.Click
-        Dim port = GetMotorGroupSelection()
+        Dim motorGroup = GetMotorGroupSelection()
         If m_CommInitialized Then
             If Me.MotorMoveModeSwitch.Value Then
-                MoveMotor(port, YMotor, Convert.ToInt32(Me.MotorYMoveRelativeControl.Value), _
+                MoveMotor(motorGroup, YMotor, Convert.ToInt32(Me.MotorYMoveRelativeControl.Value), _
                                         1, 1, m_iBoxIndex)
             Else
-                MoveMotor(port, YMotor, Convert.ToInt32(Me.MotorYMoveRelativeControl.Value), _
+                MoveMotor(motorGroup, YMotor, Convert.ToInt32(Me.MotorYMoveRelativeControl.Value), _
                                         1, 0, m_iBoxIndex)
             End If
         End If
@@ -285,13 +286,13 @@ Partial Public Class Form1
     End Sub
 
     Private Sub MotorZMoveRelativeButton_Click(sender As Object, e As EventArgs) Handles MotorZMoveRelativeButton.Click
-        Dim port = GetMotorGroupSelection()
+        Dim motorGroup = GetMotorGroupSelection()
         If m_CommInitialized Then
             If Me.MotorMoveModeSwitch.Value Then
-                MoveMotor(port, ZMotor, Convert.ToInt32(Me.MotorZMoveRelativeControl.Value), _
+                MoveMotor(motorGroup, ZMotor, Convert.ToInt32(Me.MotorZMoveRelativeControl.Value), _
                                         1, 1, m_iBoxIndex)
             Else
-                MoveMotor(port, ZMotor, Convert.ToInt32(Me.MotorZMoveRelativeControl.Value), _
+                MoveMotor(motorGroup, ZMotor, Convert.ToInt32(Me.MotorZMoveRelativeControl.Value), _
                                         1, 0, m_iBoxIndex)
             End If
         End If
@@ -301,16 +302,16 @@ Partial Public Class Form1
     End Sub
 
     Private Sub AllMotorsMoveAbsoluteButton_Click(sender As Object, e As EventArgs) Handles AllMotorsMoveAbsoluteButton.Click
-        Dim port = GetMotorGroupSelection()
+        Dim motorGroup = GetMotorGroupSelection()
         If m_CommInitialized Then
             If Me.MotorMoveModeSwitch.Value Then
-                MoveMotorAllAxes(port, Convert.ToInt32(Me.MotorXMoveAbsoluteControl.Value), _
+                MoveMotorAllAxes(motorGroup, Convert.ToInt32(Me.MotorXMoveAbsoluteControl.Value), _
                                     Convert.ToInt32(Me.MotorYMoveAbsoluteControl.Value), _
                                     Convert.ToInt32(Me.MotorZMoveAbsoluteControl.Value), _
                                     0, 1, m_iBoxIndex)
 
             Else
-                MoveMotorAllAxes(port, Convert.ToInt32(Me.MotorXMoveAbsoluteControl.Value), _
+                MoveMotorAllAxes(motorGroup, Convert.ToInt32(Me.MotorXMoveAbsoluteControl.Value), _
                                     Convert.ToInt32(Me.MotorYMoveAbsoluteControl.Value), _
                                     Convert.ToInt32(Me.MotorZMoveAbsoluteControl.Value), _
                                     0, 0, m_iBoxIndex)
@@ -328,16 +329,16 @@ Partial Public Class Form1
     End Sub
 
     Private Sub AllMotorsMoveRelativeButton_Click(sender As Object, e As EventArgs) Handles AllMotorsMoveRelativeButton.Click
-        Dim port = GetMotorGroupSelection()
+        Dim motorGroup = GetMotorGroupSelection()
         If m_CommInitialized Then
             If Me.MotorMoveModeSwitch.Value Then
-                MoveMotorAllAxes(port, Convert.ToInt32(Me.MotorXMoveRelativeControl.Value), _
+                MoveMotorAllAxes(motorGroup, Convert.ToInt32(Me.MotorXMoveRelativeControl.Value), _
                                     Convert.ToInt32(Me.MotorYMoveRelativeControl.Value), _
                                     Convert.ToInt32(Me.MotorZMoveRelativeControl.Value), _
                                     1, 1, m_iBoxIndex)
 
             Else
-                MoveMotorAllAxes(port, Convert.ToInt32(Me.MotorXMoveRelativeControl.Value), _
+                MoveMotorAllAxes(motorGroup, Convert.ToInt32(Me.MotorXMoveRelativeControl.Value), _
                                     Convert.ToInt32(Me.MotorYMoveRelativeControl.Value), _
                                     Convert.ToInt32(Me.MotorZMoveRelativeControl.Value), _
                                     1, 0, m_iBoxIndex)
@@ -358,38 +359,38 @@ Partial Public Class Form1
     End Sub
 
     Private Sub MotorXReadPositionButton_Click(sender As Object, e As EventArgs) Handles MotorXReadPositionButton.Click
-        Dim port = GetMotorGroupSelection()
+        Dim motorGroup = GetMotorGroupSelection()
         If m_CommInitialized Then
             ' Only the read handlers take positions from the box. Each read replaces whatever the
             ' move and initial-position handlers cached for that axis.
-            m_XMotorPosition = GetMotorPosition(port, XMotor, m_iBoxIndex)
+            m_XMotorPosition = GetMotorPosition(motorGroup, XMotor, m_iBoxIndex)
             Me.MotorXPositionLabel.Text = m_XMotorPosition.ToString()
         End If
     End Sub
 
     Private Sub MotorYReadPositionButton_Click(sender As Object, e As EventArgs) Handles MotorYReadPositionButton.Click
-        Dim port = GetMotorGroupSelection()
+        Dim motorGroup = GetMotorGroupSelection()
         If m_CommInitialized Then
-            m_YMotorPosition = GetMotorPosition(port, YMotor, m_iBoxIndex)
+            m_YMotorPosition = GetMotorPosition(motorGroup, YMotor, m_iBoxIndex)
             Me.MotorYPositionLabel.Text = m_YMotorPosition.ToString()
         End If
     End Sub
 
     Private Sub MotorZReadPositionButton_Click(sender As Object, e As EventArgs) Handles MotorZReadPositionButton.Click
-        Dim port = GetMotorGroupSelection()
+        Dim motorGroup = GetMotorGroupSelection()
         If m_CommInitialized Then
-            m_ZMotorPosition = GetMotorPosition(port, ZMotor, m_iBoxIndex)
+            m_ZMotorPosition = GetMotorPosition(motorGroup, ZMotor, m_iBoxIndex)
             Me.MotorZPositionLabel.Text = m_ZMotorPosition.ToString()
         End If
     End Sub
 
     Private Sub AllMotorsReadPositionButton_Click(sender As Object, e As EventArgs) Handles AllMotorsReadPositionButton.Click
-        Dim port = GetMotorGroupSelection()
+        Dim motorGroup = GetMotorGroupSelection()
         Dim XPos, YPos, ZPos As Int32
         If m_CommInitialized Then
             ' XPos, YPos and ZPos start at 0. Whatever they hold after this call is copied
             ' unchanged to the cache and the labels.
-            GetMotorPositionAllAxes(port, XPos, YPos, ZPos, m_iBoxIndex)
+            GetMotorPositionAllAxes(motorGroup, XPos, YPos, ZPos, m_iBoxIndex)
             m_XMotorPosition = XPos
             Me.MotorXPositionLabel.Text = XPos.ToString
             m_YMotorPosition = YPos

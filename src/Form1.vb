@@ -29,10 +29,10 @@ Partial Public Class Form1
     End Function
     ''' <summary>
     ''' The marshaler matches arguments by position and type only, so parameter names such as
-    ''' yAcceleratoin can change freely. The X, Y, Z order and the 32-bit widths must stay exactly
+    ''' yAcceleration can change freely. The X, Y, Z order and the 32-bit widths must stay exactly
     ''' as the export takes them.
     ''' </summary>
-    <Runtime.InteropServices.DllImport("SerialMotorBoxDll.dll", CharSet:=Runtime.InteropServices.CharSet.Auto, SetLastError:=True)> Private Shared Function SetMotorAccelerationAllAxes(ByVal motorGroup As Short, ByVal xAcceleration As Integer, ByVal yAcceleratoin As Integer, ByVal zAcceleration As Integer, ByVal boxIndex As Integer) As Integer
+    <Runtime.InteropServices.DllImport("SerialMotorBoxDll.dll", CharSet:=Runtime.InteropServices.CharSet.Auto, SetLastError:=True)> Private Shared Function SetMotorAccelerationAllAxes(ByVal motorGroup As Short, ByVal xAcceleration As Integer, ByVal yAcceleration As Integer, ByVal zAcceleration As Integer, ByVal boxIndex As Integer) As Integer
     End Function
     <Runtime.InteropServices.DllImport("SerialMotorBoxDll.dll", CharSet:=Runtime.InteropServices.CharSet.Auto, SetLastError:=True)> Private Shared Function SetMotorSpeedAllAxes(ByVal motorGroup As Short, ByVal xSpeed As Integer, ByVal ySpeed As Integer, ByVal zSpeed As Integer, ByVal boxIndex As Integer) As Integer
     End Function
@@ -57,7 +57,7 @@ Partial Public Class Form1
     ''' straight into the caller's variables. If a property is passed instead of a variable, VB
     ''' copies the value in before the call and back out after it.
     ''' </summary>
-    <Runtime.InteropServices.DllImport("SerialMotorBoxDll.dll", CharSet:=Runtime.InteropServices.CharSet.Auto, SetLastError:=True)> Private Shared Function GetMotorPositionAllAxes(ByVal motorGroup As Short, ByRef xMotor As Integer, ByRef yMotor As Integer, ByRef zMotor As Integer, ByVal boxIndex As Integer) As Integer
+    <Runtime.InteropServices.DllImport("SerialMotorBoxDll.dll", CharSet:=Runtime.InteropServices.CharSet.Auto, SetLastError:=True)> Private Shared Function GetMotorPositionAllAxes(ByVal motorGroup As Short, ByRef xPosition As Integer, ByRef yPosition As Integer, ByRef zPosition As Integer, ByVal boxIndex As Integer) As Integer
     End Function
     <Runtime.InteropServices.DllImport("SerialMotorBoxDll.dll", CharSet:=Runtime.InteropServices.CharSet.Auto, SetLastError:=True)> Private Shared Function HomeMotor(ByVal motorGroup As Short, ByVal motor As Short, ByVal boxIndex As Integer) As Integer
     End Function
@@ -75,7 +75,7 @@ Partial Public Class Form1
     ''' The second argument is a 16-bit Short. Byte values, as kept in m_ShutterPulseDuration, widen
     ''' into it without loss, so 0 to 255 pass through unchanged.
     ''' </summary>
-    <Runtime.InteropServices.DllImport("SerialMotorBoxDll.dll", CharSet:=Runtime.InteropServices.CharSet.Auto, SetLastError:=True)> Private Shared Function SetShutterPulseDuration(ByVal shutterNumber As Short, ByVal shutterState As Short, ByVal boxIndex As Integer) As Integer
+    <Runtime.InteropServices.DllImport("SerialMotorBoxDll.dll", CharSet:=Runtime.InteropServices.CharSet.Auto, SetLastError:=True)> Private Shared Function SetShutterPulseDuration(ByVal shutterNumber As Short, ByVal pulseDuration As Short, ByVal boxIndex As Integer) As Integer
     End Function
     <Runtime.InteropServices.DllImport("SerialMotorBoxDll.dll", CharSet:=Runtime.InteropServices.CharSet.Auto, SetLastError:=True)> Private Shared Function EnableDACs(ByVal boxIndex As Integer) As Integer
     End Function
@@ -89,7 +89,7 @@ Partial Public Class Form1
     End Function
     <Runtime.InteropServices.DllImport("SerialMotorBoxDll.dll", CharSet:=Runtime.InteropServices.CharSet.Auto, SetLastError:=True)> Private Shared Function ReadDigitalInputs(ByRef digitalInputs As Short, ByVal boxIndex As Integer) As Integer
     End Function
-    <Runtime.InteropServices.DllImport("SerialMotorBoxDll.dll", CharSet:=Runtime.InteropServices.CharSet.Auto, SetLastError:=True)> Private Shared Function ReadKnobBoxSwitches(ByRef digitalInputs As Short, ByVal boxIndex As Integer) As Integer
+    <Runtime.InteropServices.DllImport("SerialMotorBoxDll.dll", CharSet:=Runtime.InteropServices.CharSet.Auto, SetLastError:=True)> Private Shared Function ReadKnobBoxSwitches(ByRef knobBoxSwitches As Short, ByVal boxIndex As Integer) As Integer
     End Function
     ''' <summary>
     ''' Short is 16 bits. Eight output check boxes build a mask of at most &amp;HFF = 255, which
