@@ -662,10 +662,9 @@ Partial Public Class Form1
 
 
     ''' <summary>
-    ''' In the shown code this handler is the only path by which a DAC1 value reaches the box. The
-    ''' scroll bar and the zero button both write DAC1Control.Value and leave the sending to this
-    ''' handler. The other eleven DAC handlers follow the same pattern with their own channel
-    ''' number.
+    ''' This handler is the only path by which a DAC1 value reaches the box. The scroll bar and the
+    ''' zero button both write DAC1Control.Value and leave the sending to this handler. The other
+    ''' eleven DAC handlers follow the same pattern with their own channel number.
     ''' </summary>
     Private Sub DAC1Control_ValueChanged(sender As Object, e As EventArgs) Handles DAC1Control.ValueChanged
         If m_CommInitialized Then
